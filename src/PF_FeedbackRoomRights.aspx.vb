@@ -54,7 +54,7 @@ Public Class PF_FeedbackRoomRights
     End Function
     Private Function loadGroups() As Boolean
         Dim dt As New DataTable
-        Dim ssBll As New PFeedBackBLL
+        Dim ssBll As New PatientFeedBackBLL
         Try
 
             If ddlEmployee.SelectedIndex > 0 Then

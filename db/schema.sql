@@ -1,0 +1,39 @@
+-- Tables of the Patient Feed Room Rights page (PostgreSQL).
+CREATE TABLE EMPLOYEE (
+    EMPCODE varchar(20) PRIMARY KEY,
+    EMPNAME varchar(100) NOT NULL,
+    MODULE  varchar(20) NOT NULL
+);
+CREATE TABLE NURSINGSTATION (
+    NS_CODE  varchar(20) PRIMARY KEY,
+    NSC_DESC varchar(100) NOT NULL
+);
+CREATE TABLE BED (
+    BD_CODE varchar(20) PRIMARY KEY,
+    BDC_NO  varchar(20) NOT NULL,
+    NS_CODE varchar(20) NOT NULL REFERENCES NURSINGSTATION
+);
+CREATE TABLE OPDTYPE (
+    OPDC_CODE varchar(20) PRIMARY KEY,
+    OPDC_DESC varchar(100) NOT NULL
+);
+CREATE TABLE PFGROUP (
+    GR_CODE  varchar(20) PRIMARY KEY,
+    GRC_DESC varchar(100) NOT NULL
+);
+-- The rights: which beds, OPD types and groups an employee handles.
+CREATE TABLE PFROOMRIGHTS (
+    em_code varchar(20) NOT NULL REFERENCES EMPLOYEE,
+    BD_CODE varchar(20) NOT NULL REFERENCES BED,
+    PRIMARY KEY (em_code, BD_CODE)
+);
+CREATE TABLE PFOPDRIGHTS (
+    em_code   varchar(20) NOT NULL REFERENCES EMPLOYEE,
+    OPDC_CODE varchar(20) NOT NULL REFERENCES OPDTYPE,
+    PRIMARY KEY (em_code, OPDC_CODE)
+);
+CREATE TABLE PFGROUPRIGHTS (
+    em_code varchar(20) NOT NULL REFERENCES EMPLOYEE,
+    GR_CODE varchar(20) NOT NULL REFERENCES PFGROUP,
+    PRIMARY KEY (em_code, GR_CODE)
+);
