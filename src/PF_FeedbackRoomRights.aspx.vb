@@ -110,6 +110,8 @@ Public Class PF_FeedbackRoomRights
             ddlNS.DataTextField = "NSC_DESC"
             ddlNS.DataBind()
             ddlNS.Items.Insert(0, "--Select--")
+            ' Mono re-applies a posted index after DataBind; this puts the list back on "--Select--".
+            ddlNS.SelectedIndex = 0
             GetNursingStation = True
         Catch ex As Exception
             Call New GenFunction().AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
@@ -320,7 +322,7 @@ Public Class PF_FeedbackRoomRights
                 Next
 
 
-                If _dtMain.Rows.Count > 0 Then
+                If ars.Count > 0 Then
                     grdAssBeds.DataSource = _dtMain
                     grdAssBeds.DataBind()
                     RunScript("ShowError('Info','Beds Added.');")
