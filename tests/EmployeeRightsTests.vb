@@ -6,7 +6,7 @@ Imports Xunit
 ''' <summary>The jobs of the page, run through the served page as a browser runs them.</summary>
 Public Class EmployeeRightsTests
     ''' <summary>Gives an employee exactly these bed, OPD-type and group rights.</summary>
-    Private Shared Sub SetRights(employee As String, beds As String, opds As String, groups As String)
+    Friend Shared Sub SetRights(employee As String, beds As String, opds As String, groups As String)
         PageClient.Sql($"DELETE FROM PFROOMRIGHTS WHERE em_code = '{employee}'; DELETE FROM PFOPDRIGHTS WHERE em_code = '{employee}'; DELETE FROM PFGROUPRIGHTS WHERE em_code = '{employee}';
             INSERT INTO PFROOMRIGHTS SELECT '{employee}', BD_CODE FROM BED WHERE BD_CODE = ANY('{{{beds}}}');
             INSERT INTO PFOPDRIGHTS SELECT '{employee}', OPDC_CODE FROM OPDTYPE WHERE OPDC_CODE = ANY('{{{opds}}}');
