@@ -7,16 +7,16 @@ Imports Xunit
 Public Class EmployeeRightsTests
     ''' <summary>Gives an employee exactly these bed, OPD-type and group rights.</summary>
     Friend Shared Sub SetRights(employee As String, beds As String, opds As String, groups As String)
-        PageClient.Sql($"DELETE FROM PFROOMRIGHTS WHERE em_code = '{employee}'; DELETE FROM PFOPDRIGHTS WHERE em_code = '{employee}'; DELETE FROM PFGROUPRIGHTS WHERE em_code = '{employee}';
-            INSERT INTO PFROOMRIGHTS SELECT '{employee}', BD_CODE FROM BED WHERE BD_CODE = ANY('{{{beds}}}');
-            INSERT INTO PFOPDRIGHTS SELECT '{employee}', OPDC_CODE FROM OPDTYPE WHERE OPDC_CODE = ANY('{{{opds}}}');
-            INSERT INTO PFGROUPRIGHTS SELECT '{employee}', GR_CODE FROM PFGROUP WHERE GR_CODE = ANY('{{{groups}}}')")
+        PageClient.Sql("DELETE FROM PFROOMRIGHTS WHERE em_code = @p0; DELETE FROM PFOPDRIGHTS WHERE em_code = @p0; DELETE FROM PFGROUPRIGHTS WHERE em_code = @p0;
+            INSERT INTO PFROOMRIGHTS SELECT @p0, BD_CODE FROM BED WHERE BD_CODE = ANY(@p1);
+            INSERT INTO PFOPDRIGHTS SELECT @p0, OPDC_CODE FROM OPDTYPE WHERE OPDC_CODE = ANY(@p2);
+            INSERT INTO PFGROUPRIGHTS SELECT @p0, GR_CODE FROM PFGROUP WHERE GR_CODE = ANY(@p3)", employee, beds.Split(","c), opds.Split(","c), groups.Split(","c))
     End Sub
 
     Private Shared Function Rights(employee As String) As String
-        Return String.Join(",", PageClient.Sql($"SELECT BD_CODE FROM PFROOMRIGHTS WHERE em_code = '{employee}' ORDER BY 1;
-            SELECT OPDC_CODE FROM PFOPDRIGHTS WHERE em_code = '{employee}' ORDER BY 1;
-            SELECT GR_CODE FROM PFGROUPRIGHTS WHERE em_code = '{employee}' ORDER BY 1"))
+        Return String.Join(",", PageClient.Sql("SELECT BD_CODE FROM PFROOMRIGHTS WHERE em_code = @p0 ORDER BY 1;
+            SELECT OPDC_CODE FROM PFOPDRIGHTS WHERE em_code = @p0 ORDER BY 1;
+            SELECT GR_CODE FROM PFGROUPRIGHTS WHERE em_code = @p0 ORDER BY 1", employee))
     End Function
 
     Private Shared Function Ticked(page As PageClient, grid As String) As String()
@@ -26,7 +26,7 @@ Public Class EmployeeRightsTests
     <Fact>
     Public Sub J1_OpenPageListsEmployeesStationsOpdTypesAndGroups()
         Dim page = PageClient.Open()
-        Dim employees = PageClient.Sql("SELECT EMPNAME FROM EMPLOYEE WHERE MODULE = 'PF' ORDER BY EMPNAME")
+        Dim employees = PageClient.Sql("SELECT EMPNAME FROM EMPLOYEE WHERE MODULE = @p0 ORDER BY EMPNAME", "PF")
         employees.Insert(0, "--Select--")
         Assert.Equal(employees, page.Options("ddlEmployee").Select(Function(o) o.Text))
         Assert.Equal("E01", page.Options("ddlEmployee").Find(Function(o) o.Text = "Anna Berg").Value)

@@ -94,13 +94,17 @@ Public Class PageClient
         Return If(found.Success, WebUtility.HtmlDecode(found.Groups(1).Value), Nothing)
     End Function
 
-    ''' <summary>Runs SQL on the page's database, as src/web.config names it, and returns the first column.</summary>
-    Public Shared Function Sql(text As String) As List(Of String)
+    ''' <summary>Runs SQL with values @p0, @p1, ... on the page's database that src/web.config names; returns the first column.</summary>
+    Public Shared Function Sql(text As String, ParamArray values() As Object) As List(Of String)
         Dim connection As String = XDocument.Load(IO.Path.Combine(Root, "src", "web.config")).Descendants("add").First(Function(a) a.@name = "CAS").@connectionString
         Dim result As New List(Of String)
         Using db As New NpgsqlConnection(connection)
             db.Open()
-            Using reader = New NpgsqlCommand(text, db).ExecuteReader()
+            Dim command As New NpgsqlCommand(text, db)
+            For i As Integer = 0 To values.Length - 1
+                command.Parameters.AddWithValue("p" & i, values(i))
+            Next
+            Using reader = command.ExecuteReader()
                 Do
                     While reader.Read()
                         result.Add(reader.GetValue(0).ToString())
