@@ -159,14 +159,15 @@ Public Class PF_FeedbackRoomRights
     End Sub
 
     ''' <summary>
-    ''' Beds, OPD types and groups are saved in that order. Each step catches its own errors, so one
-    ''' failure does not stop the rest. Only the group step shows the success message.
+    ''' Beds and OPD types are saved in that order. Each step catches its own errors, so a failure in
+    ''' one does not stop the other. Groups, whose step shows the success message, are saved only when
+    ''' both succeeded.
     ''' </summary>
     Protected Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
         If ddlEmployee.SelectedIndex > 0 Then
-            AssignBedToEmployee()
-            AssignOPDToEmployee()
-            AssignGroupToEmployee()
+            If AssignBedToEmployee() And AssignOPDToEmployee() Then
+                AssignGroupToEmployee()
+            End If
             If ddlNS.SelectedIndex > 0 Then
                 ddlNS.SelectedIndex = 0
             End If
@@ -198,8 +199,9 @@ Public Class PF_FeedbackRoomRights
                         ars.Add(grdAssBeds.DataKeys(i).Values(0).ToString)
                     End If
                 Next
-                If _pfBll.AssignBedToEmployee(ddlEmployee.SelectedItem.Value, ars) Then
-
+                If Not _pfBll.AssignBedToEmployee(ddlEmployee.SelectedItem.Value, ars) Then
+                    RunScript("ShowError('Error','Failed to Save Beds.');")
+                    Return False
                 End If
 
             End If
@@ -225,8 +227,9 @@ Public Class PF_FeedbackRoomRights
                         ars.Add(grdOPD.DataKeys(i).Value.ToString)
                     End If
                 Next
-                If _pfBll.AssignOPDToEmployee(ddlEmployee.SelectedItem.Value, ars) Then
-
+                If Not _pfBll.AssignOPDToEmployee(ddlEmployee.SelectedItem.Value, ars) Then
+                    RunScript("ShowError('Error','Failed to Save OPD Types.');")
+                    Return False
                 End If
 
             End If
@@ -253,6 +256,9 @@ Public Class PF_FeedbackRoomRights
                 Next
                 If _pfBll.AssignGroupToEmployee(ddlEmployee.SelectedItem.Value, ars) Then
                     RunScript("ShowError('Info','Data Saved Successfully')")
+                Else
+                    RunScript("ShowError('Error','Failed to Save Groups.');")
+                    Return False
                 End If
             End If
 

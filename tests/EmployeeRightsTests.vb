@@ -93,6 +93,16 @@ Public Class EmployeeRightsTests
         Assert.Equal({"Ward B B-202"}, Ticked(page, "grdAssBeds"))
         Assert.Equal({"General"}, Ticked(page, "grdOPD"))
         Assert.Equal("--Select--", page.Fields("ddlNS"))
+        ' A bed right that cannot be stored: the error shows, and no success after it.
+        PageClient.Sql("ALTER TABLE PFROOMRIGHTS ADD CONSTRAINT no_insert CHECK (false) NOT VALID")
+        Try
+            page.Post("btnSave")
+        Finally
+            PageClient.Sql("ALTER TABLE PFROOMRIGHTS DROP CONSTRAINT no_insert")
+        End Try
+        Assert.True(page.Shows("Error", "Failed to Fill Employees."))
+        Assert.False(page.Shows("Info", "Data Saved Successfully"))
+        Assert.Equal("BD05,OP1,G1", Rights("E02"))
     End Sub
 
     <Fact>
