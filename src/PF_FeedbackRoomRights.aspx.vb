@@ -29,7 +29,6 @@ Public Class PF_FeedbackRoomRights
 
     Function fillOPDTypes() As Boolean
         Dim dt As New DataTable
-        Dim ssBll As New SettingsBLL
         Try
 
             ' Index 0 is the "--Select--" item, so only a real employee code is passed. Otherwise
@@ -54,7 +53,6 @@ Public Class PF_FeedbackRoomRights
     End Function
     Private Function loadGroups() As Boolean
         Dim dt As New DataTable
-        Dim ssBll As New PatientFeedBackBLL
         Try
 
             If ddlEmployee.SelectedIndex > 0 Then
@@ -77,10 +75,10 @@ Public Class PF_FeedbackRoomRights
 
     Function fillEmployee() As Boolean
         Dim dt As New DataTable
-        Dim ssBll As New HouseKeepingBLL
+        Dim house As New HouseKeepingBLL
         Try
 
-            dt = ssBll.GetEmployee("PF", "", "")
+            dt = house.GetEmployee("PF", "", "")
 
             If dt.Rows.Count > 0 And Not IsNothing(dt) Then
                 ddlEmployee.DataSource = dt
@@ -103,7 +101,6 @@ Public Class PF_FeedbackRoomRights
             Dim dt As DataTable
             Dim House As New HouseKeepingBLL
 
-            dt = New DataTable()
             dt = House.GetNursingStation("")
             ddlNS.DataSource = dt
             ddlNS.DataValueField = "NS_CODE"
@@ -130,7 +127,6 @@ Public Class PF_FeedbackRoomRights
     End Sub
     Protected Sub ddlNS_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ddlNS.SelectedIndexChanged
         Try
-            Dim house As New HouseKeepingBLL
             Dim dt As New DataTable
 
             If ddlEmployee.SelectedIndex > 0 Then
@@ -185,7 +181,6 @@ Public Class PF_FeedbackRoomRights
         End If
     End Sub
     Function AssignBedToEmployee() As Boolean
-        Dim dt As New DataTable
         Dim ars As New ArrayList
         Try
 
@@ -215,7 +210,6 @@ Public Class PF_FeedbackRoomRights
         End Try
     End Function
     Function AssignOPDToEmployee() As Boolean
-        Dim dt As New DataTable
         Dim ars As New ArrayList
         Try
 
@@ -243,7 +237,6 @@ Public Class PF_FeedbackRoomRights
         End Try
     End Function
     Function AssignGroupToEmployee() As Boolean
-        Dim dt As New DataTable
         Dim ars As New ArrayList
         Try
 
@@ -293,10 +286,7 @@ Public Class PF_FeedbackRoomRights
         loadGroups()
     End Sub
     Protected Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        Dim dt As New DataTable
         Dim ars As New ArrayList
-        Dim arsNSName As New ArrayList
-        Dim code As String = ""
         If ddlEmployee.SelectedIndex > 0 Then
             If grdBed.Rows.Count > 0 Then
 
@@ -311,12 +301,6 @@ Public Class PF_FeedbackRoomRights
                     Dim chk As CheckBox = DirectCast(grdBed.Rows(i).FindControl("chkBedNo"), CheckBox)
                     If chk.Checked Then
                         ars.Add(grdBed.DataKeys(i).Values(0).ToString)
-                        arsNSName.Add(grdBed.DataKeys(i).Values(1).ToString)
-                        If code = "" Then
-                            code = grdBed.DataKeys(i).Value.ToString
-                        Else
-                            code += "','" & grdBed.DataKeys(i).Value.ToString
-                        End If
                         ' Skips a bed whose BD_CODE is already in the list, so adding the same bed
                         ' twice leaves one row.
                         If _dtMain.Select("[BD_CODE]='" & grdBed.DataKeys(i).Values(0).ToString & "'").Count = 0 Then
