@@ -186,7 +186,7 @@ Namespace ASP
             list.ID = "ddlEmployee"
             CType(list, IAttributeAccessor).SetAttribute("name", "D1")
             CType(list, IAttributeAccessor).SetAttribute("Style", "width: 44%")
-            list.TabIndex = CShort(1)
+            list.TabIndex = 1
             list.CssClass = "Mandatory"
             ' Choosing an employee posts back at once. Because the list sits inside
             ' UpdatePanelBed, that postback is partial.
@@ -317,7 +317,7 @@ Namespace ASP
             check.TemplateControl = Me
             check.ApplyStyleSheetSkin(Me)
             check.ID = "chkOpd"
-            AddHandler check.DataBinding, AddressOf __DataBinding__control21
+            AddHandler check.DataBinding, AddressOf __DataBindingchkOpd
             Return check
         End Function
 
@@ -326,10 +326,8 @@ Namespace ASP
         ''' currently being bound, so OPD data must carry a status column. The IIf yields "False" or
         ''' "True", and CBool turns that into Checked.
         ''' </summary>
-        Public Sub __DataBinding__control21(ByVal sender As Object, ByVal e As EventArgs)
-            Dim dataItemContainer As IDataItemContainer
+        Public Sub __DataBindingchkOpd(ByVal sender As Object, ByVal e As EventArgs)
             Dim target As CheckBox = CType(sender, CheckBox)
-            dataItemContainer = CType(target.BindingContainer, IDataItemContainer)
             target.Checked = CBool(IIf(Me.Eval("status") = False, "False", "True"))
         End Sub
 
@@ -403,7 +401,7 @@ Namespace ASP
             check.TemplateControl = Me
             check.ApplyStyleSheetSkin(Me)
             check.ID = "chkgroup"
-            AddHandler check.DataBinding, AddressOf __DataBinding__control27
+            AddHandler check.DataBinding, AddressOf __DataBindingchkgroup
             Return check
         End Function
 
@@ -411,10 +409,8 @@ Namespace ASP
         ''' As for OPD rows, this reads "status" from the group row being bound, so group data must
         ''' carry that column.
         ''' </summary>
-        Public Sub __DataBinding__control27(ByVal sender As Object, ByVal e As EventArgs)
-            Dim dataItemContainer As IDataItemContainer
+        Public Sub __DataBindingchkgroup(ByVal sender As Object, ByVal e As EventArgs)
             Dim target As CheckBox = CType(sender, CheckBox)
-            dataItemContainer = CType(target.BindingContainer, IDataItemContainer)
             target.Checked = CBool(IIf(Me.Eval("status") = False, "False", "True"))
         End Sub
 
