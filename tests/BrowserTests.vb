@@ -3,10 +3,10 @@ Imports OpenQA.Selenium.Chrome
 Imports OpenQA.Selenium.Support.UI
 Imports Xunit
 
-''' <summary>J6: the page's script in headless Chromium (Debian's chromium and chromedriver).</summary>
+''' <summary>The page's script in headless Chromium (Debian's chromium and chromedriver).</summary>
 Public Class BrowserTests
     <Fact>
-    Public Sub J6_SelectAllBoxesAndMessagesWorkInTheBrowser()
+    Public Sub SelectAllBoxesAndMessagesWorkInTheBrowser()
         EmployeeRightsTests.SetRights("E01", "BD01,BD04", "", "")
         Dim options As New ChromeOptions With {.BinaryLocation = "/usr/bin/chromium"}
         options.AddArguments("--headless", "--no-sandbox", "--disable-gpu", "--disable-quic", "--no-first-run", "--disable-background-networking",

@@ -24,7 +24,7 @@ Public Class EmployeeRightsTests
     End Function
 
     <Fact>
-    Public Sub J1_OpenPageListsEmployeesStationsOpdTypesAndGroups()
+    Public Sub OpenPageListsEmployeesStationsOpdTypesAndGroups()
         Dim page = PageClient.Open()
         Dim employees = PageClient.Sql("SELECT EMPNAME FROM EMPLOYEE WHERE MODULE = @p0 ORDER BY EMPNAME", "PF")
         employees.Insert(0, "--Select--")
@@ -38,7 +38,7 @@ Public Class EmployeeRightsTests
     End Sub
 
     <Fact>
-    Public Sub J2_ChooseEmployeeShowsTheRightsHeHolds()
+    Public Sub ChooseEmployeeShowsTheRightsHeHolds()
         SetRights("E01", "BD01,BD04", "OP2", "G2")
         Dim page = PageClient.Open().Choose("ddlEmployee", "E01")
         Assert.Equal({"Ward A A-101", "Ward B B-201"}, Ticked(page, "grdAssBeds"))
@@ -48,14 +48,14 @@ Public Class EmployeeRightsTests
     End Sub
 
     <Fact>
-    Public Sub J3_ChooseStationListsItsBedsTheEmployeeLacks()
+    Public Sub ChooseStationListsItsBedsTheEmployeeLacks()
         SetRights("E01", "BD01", "", "")
         Dim page = PageClient.Open().Choose("ddlEmployee", "E01").Choose("ddlNS", "NS1")
         Assert.Equal({"A-102", "A-103"}, page.Rows("grdBed").Select(Function(r) r.Text))
     End Sub
 
     <Fact>
-    Public Sub J4_AddToListJoinsTickedBedsOnce()
+    Public Sub AddToListJoinsTickedBedsOnce()
         SetRights("E01", "BD01", "", "")
         Dim page = PageClient.Open().Choose("ddlEmployee", "E01").Choose("ddlNS", "NS1")
         page.Tick("grdBed", "A-102")
@@ -80,7 +80,7 @@ Public Class EmployeeRightsTests
     End Sub
 
     <Fact>
-    Public Sub J5_SaveMakesTheTickedRowsTheRights()
+    Public Sub SaveMakesTheTickedRowsTheRights()
         SetRights("E02", "", "", "")
         Dim page = PageClient.Open().Choose("ddlEmployee", "E02").Choose("ddlNS", "NS2")
         page.Tick("grdBed", "B-202")
@@ -131,7 +131,7 @@ Public Class EmployeeRightsTests
     End Sub
 
     <Fact>
-    Public Sub J7_FailingDataCallShowsItsMessageAndLogsIt()
+    Public Sub FailingDataCallShowsItsMessageAndLogsIt()
         Dim log As String = IO.Path.Combine(PageClient.Root, "src", "App_Data", "ErrorLog.txt")
         Dim lines As Integer = If(IO.File.Exists(log), IO.File.ReadAllLines(log).Length, 0)
         PageClient.Sql("ALTER TABLE EMPLOYEE RENAME TO EMPLOYEE_OFF")
